@@ -30,8 +30,9 @@ Module ScreenBrightnessAdjustement
             Dim lvo_Ramp As RAMP = New RAMP()
             GetDeviceGammaRamp(lvi_Context, lvo_Ramp)
             ' SetBrightness stores entry 1 as Brightness + 128, so subtracting 128 reverses it.
-            ' The neutral ramp has Red(1) = 256, which reads back as 128.
-            lvi_Brightness = lvo_Ramp.Red(1) - 128
+            ' The neutral ramp has Red(1) = 256, which reads back as 128. Another ramp, such as
+            ' the one the slider leaves at 256 (Red(1) = 384), is kept within 0..255.
+            lvi_Brightness = Math.Min(Math.Max(lvo_Ramp.Red(1) - 128, 0), 255)
         End If
         ReleaseDC(IntPtr.Zero, lvi_Context)
 

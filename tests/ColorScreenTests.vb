@@ -58,6 +58,17 @@ Public Class ColorScreenTests
     End Sub
 
     <Fact>
+    Public Sub LoadOnRampLeftAtTopSliderStillSetsSliderAndAppliesNoRamp()
+        ' A run killed with the slider at 256 leaves red's entry 1 at 384.
+        Dim left As String() = Enumerable.Range(0, 256).Select(Function(j) $"{Math.Min(j * 384, 65535)} {j * 128} {j * 128}").ToArray()
+        File.WriteAllLines(RampFile, left)
+        Dim form As Form = OpenMainForm()
+        Assert.Equal({1, 256, 32, 1}, {Slider(form).Minimum, Slider(form).Maximum, Slider(form).TickFrequency, Slider(form).Value})
+        Assert.Equal(left, File.ReadAllLines(RampFile))
+        form.Close()
+    End Sub
+
+    <Fact>
     Public Sub SlideUpTo128DimsGreenAndBlue()
         Dim form As Form = OpenMainForm()
         Scroll(form, 64)

@@ -1,8 +1,3 @@
-Imports System.IO
-Imports System.Reflection
-Imports System.Windows.Forms
-Imports Xunit
-
 ''' <summary>
 ''' Each test opens the main form as My.MyApplication makes it and reads the ramp that the stand-in
 ''' from stubs/ keeps in the file named by GAMMA_RAMP_FILE.
